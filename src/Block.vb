@@ -1,0 +1,3 @@
+Public Class Block
+
+End Class

@@ -1,0 +1,3 @@
+Public Class DirectMessage
+
+End Class

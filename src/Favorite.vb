@@ -1,0 +1,3 @@
+Public Class Favorite
+
+End Class

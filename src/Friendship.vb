@@ -1,0 +1,3 @@
+Public Class Friendship
+
+End Class

@@ -1,0 +1,3 @@
+Public Class Notification
+
+End Class

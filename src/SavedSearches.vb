@@ -1,0 +1,3 @@
+Public Class SavedSearches
+
+End Class

@@ -1,0 +1,3 @@
+Public Class SocialGraph
+
+End Class

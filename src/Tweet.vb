@@ -1,0 +1,14 @@
+Public Class Tweet
+    ''' <summary>
+    ''' Time holds the parsed creation date, not the raw service text.
+    ''' </summary>
+    Public Username As String
+    Public Status As String
+    Public Time As DateTime
+
+    Public Sub New(ByVal Username As String, ByVal Status As String, ByVal CreatedAt As DateTime)
+        Me.Username = Username
+        Me.Status = Status
+        Time = CreatedAt
+    End Sub
+End Class
