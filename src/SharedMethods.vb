@@ -47,9 +47,9 @@ Public Class SharedMethods
 
     'Returns full working directory string with delimiter
     Public Shared Function GetWorkingDirectory() As String
-        ' CodeBase is a file URI, so LocalPath turns it into a disk path; the trailing backslash
+        ' CodeBase is a file URI, so LocalPath turns it into a disk path; the trailing separator
         ' lets callers append a file name.
-        Return Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase).LocalPath) & "\"
+        Return Path.GetDirectoryName(New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase).LocalPath) & Path.DirectorySeparatorChar
     End Function
 
     Public Shared Function GetWebResponse(ByVal RequestString As String) As StreamReader

@@ -21,7 +21,7 @@ Public Class Status
         ' Must equal the number of bytes written below, or the request stream rejects the write.
         HptwitterRequest.ContentLength = NewStatusBytes.Length
 
-        ' Up to four attempts; the first successful write ends the loop, and failures are
+        ' Up to four attempts; the first successful post ends the loop, and failures are
         ' swallowed, so the caller is never told.
         For x As Integer = 0 To 3
             Try
@@ -32,6 +32,7 @@ Public Class Status
                 Dim RequestStream As Stream = HptwitterRequest.GetRequestStream()
                 RequestStream.Write(NewStatusBytes, 0, NewStatusBytes.Length)
                 RequestStream.Close()
+                HptwitterRequest.GetResponse().Close()
                 Exit For
             Catch
             End Try
