@@ -90,19 +90,19 @@ class Handler(http.server.BaseHTTPRequestHandler):
 
 
 if __name__ == '__main__':
-    folder = tempfile.mkdtemp()
-    cert, key, bundle = (os.path.join(folder, f) for f in ('cert.pem', 'key.pem', 'bundle.pem'))
-    subprocess.run(['openssl', 'req', '-x509', '-newkey', 'rsa:2048', '-nodes', '-days', '2', '-subj', '/CN=twitter.com',
-                    '-addext', 'subjectAltName=DNS:twitter.com', '-keyout', key, '-out', cert],
-                   check=True, capture_output=True)
-    TLS = ssl.SSLContext(ssl.PROTOCOL_TLS_SERVER)
-    TLS.load_cert_chain(cert, key)
-    with open(bundle, 'w') as out:
-        for name in (os.environ.get('SSL_CERT_FILE') or ssl.get_default_verify_paths().cafile, cert):
-            if name and os.path.exists(name):
-                out.write(open(name).read() + '\n')
-    server = socketserver.ThreadingTCPServer(('127.0.0.1', 0), Handler)
-    server.daemon_threads = True
-    threading.Thread(target=server.serve_forever, daemon=True).start()
-    proxy = f'http://127.0.0.1:{server.server_address[1]}'
-    sys.exit(subprocess.run(sys.argv[1:], env=dict(os.environ, http_proxy=proxy, https_proxy=proxy, SSL_CERT_FILE=bundle)).returncode)
+    with tempfile.TemporaryDirectory() as folder:
+        cert, key, bundle = (os.path.join(folder, f) for f in ('cert.pem', 'key.pem', 'bundle.pem'))
+        subprocess.run(['openssl', 'req', '-x509', '-newkey', 'rsa:2048', '-nodes', '-days', '2', '-subj', '/CN=twitter.com',
+                        '-addext', 'subjectAltName=DNS:twitter.com', '-keyout', key, '-out', cert],
+                       check=True, capture_output=True)
+        TLS = ssl.SSLContext(ssl.PROTOCOL_TLS_SERVER)
+        TLS.load_cert_chain(cert, key)
+        with open(bundle, 'w') as out:
+            for name in (os.environ.get('SSL_CERT_FILE') or ssl.get_default_verify_paths().cafile, cert):
+                if name and os.path.exists(name):
+                    out.write(open(name).read() + '\n')
+        server = socketserver.ThreadingTCPServer(('127.0.0.1', 0), Handler)
+        server.daemon_threads = True
+        threading.Thread(target=server.serve_forever, daemon=True).start()
+        proxy = f'http://127.0.0.1:{server.server_address[1]}'
+        sys.exit(subprocess.run(sys.argv[1:], env=dict(os.environ, http_proxy=proxy, https_proxy=proxy, SSL_CERT_FILE=bundle)).returncode)
