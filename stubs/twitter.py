@@ -18,12 +18,17 @@ with open(os.path.join(HERE, 'accounts.txt')) as data:
             ACCOUNTS[name] = (password, follows)
 STATUSES = []  # (screen name, text, time), newest first
 LOCK = threading.Lock()
+CHALLENGE = [('WWW-Authenticate', 'Basic realm="Twitter API"')]
 
 
 def status_xml(name, text, posted):
     created = time.strftime('%a %b %d %H:%M:%S +0000 %Y', time.gmtime(posted))
     return (f'<status>\n<created_at>{created}</created_at>\n<text>{escape(text)}</text>\n'
             f'<user>\n<screen_name>{name}</screen_name>\n</user>\n</status>\n')
+
+
+def statuses_xml(statuses):
+    return '<statuses type="array">\n' + ''.join(status_xml(*s) for s in statuses) + '</statuses>\n'
 
 
 class Handler(http.server.BaseHTTPRequestHandler):
@@ -61,11 +66,11 @@ class Handler(http.server.BaseHTTPRequestHandler):
         query = {key: values[0] for key, values in parse_qs(url.query).items()}
         if url.path == '/statuses/public_timeline.xml':
             with LOCK:
-                return self.answer(200, '<statuses type="array">\n' + ''.join(status_xml(*s) for s in STATUSES) + '</statuses>\n')
+                return self.answer(200, statuses_xml(STATUSES))
         if url.path not in ('/statuses/user_timeline.xml', '/statuses/friends.xml'):
             return self.answer(404)
         if not self.signed_in():
-            return self.answer(401, headers=[('WWW-Authenticate', 'Basic realm="Twitter API"')])
+            return self.answer(401, headers=CHALLENGE)
         name = query.get('screen_name')
         if name not in ACCOUNTS:
             return self.answer(404)
@@ -74,7 +79,7 @@ class Handler(http.server.BaseHTTPRequestHandler):
             return self.answer(200, '<users type="array">\n' + users + '</users>\n')
         with LOCK:
             own = [s for s in STATUSES if s[0] == name][:int(query.get('count', 20))]
-        self.answer(200, '<statuses type="array">\n' + ''.join(status_xml(*s) for s in own) + '</statuses>\n')
+        self.answer(200, statuses_xml(own))
 
     def do_POST(self):
         body = self.rfile.read(int(self.headers.get('Content-Length', 0))).decode()
@@ -82,7 +87,7 @@ class Handler(http.server.BaseHTTPRequestHandler):
             return self.answer(404)
         name = self.signed_in()
         if not name:
-            return self.answer(401, headers=[('WWW-Authenticate', 'Basic realm="Twitter API"')])
+            return self.answer(401, headers=CHALLENGE)
         status = (name, parse_qs(body, keep_blank_values=True).get('status', [''])[0], time.time())
         with LOCK:
             STATUSES.insert(0, status)
