@@ -23,24 +23,24 @@ Public Class SharedMethods
         Year = TwitterDate.Substring(25, 5).Trim()
 
         ' The sample gives "06-Feb-2010 23:05:57"; the "+0000" offset is dropped, and the string
-        ' is parsed with the current culture.
+        ' is parsed with the invariant culture, whose month names and calendar are the service's.
         DateString = String.Format("{0}-{1}-{2} {3}", Day, Month, TwitterDate.Substring(25, 5).Trim, Time)
 
-        Return DateTime.Parse(DateString)
+        Return DateTime.Parse(DateString, Globalization.CultureInfo.InvariantCulture)
     End Function
 
     'Replaces encoded text from twitter with the readable equivalent
     Public Shared Function MakeReadableText(ByVal Input As String) As String
         ' Only these nine sequences are replaced; any other text is returned unchanged.
-        Input = Input.Replace("#252;", "ü")
-        Input = Input.Replace("#228;", "ä")
-        Input = Input.Replace("#246;", "ö")
-        Input = Input.Replace("#214;", "Ö")
-        Input = Input.Replace("#220;", "Ü")
-        Input = Input.Replace("#196;", "Ä")
-        Input = Input.Replace("quot;", Chr(34))
-        Input = Input.Replace("amp;lt;", "<")
-        Input = Input.Replace("amp;gt;", ">")
+        Input = Input.Replace("&#252;", "ü")
+        Input = Input.Replace("&#228;", "ä")
+        Input = Input.Replace("&#246;", "ö")
+        Input = Input.Replace("&#214;", "Ö")
+        Input = Input.Replace("&#220;", "Ü")
+        Input = Input.Replace("&#196;", "Ä")
+        Input = Input.Replace("&quot;", Chr(34))
+        Input = Input.Replace("&amp;lt;", "<")
+        Input = Input.Replace("&amp;gt;", ">")
 
         Return Input
     End Function

@@ -14,16 +14,16 @@ Public Class Status
         Dim NewStatusBytes As Byte() = Encoding.ASCII.GetBytes("status=" & Uri.EscapeDataString(If(Status, "")))
 
         Dim HptwitterRequest As HttpWebRequest
-        HptwitterRequest = WebRequest.Create("https://twitter.com/statuses/update.xml")
-        HptwitterRequest.Method = "POST"
-        HptwitterRequest.Headers.Add("Authorization", "Basic " & HptwitterCredentials)
-        HptwitterRequest.ContentType = "application/x-www-form-urlencoded"
-        ' Must equal the number of bytes written below, or the request stream rejects the write.
-        HptwitterRequest.ContentLength = NewStatusBytes.Length
 
-        ' Up to four attempts; the first successful post ends the loop, and failures are
-        ' swallowed, so the caller is never told.
+        ' Up to four attempts, each on a new request; the first successful post ends the loop, and
+        ' the fourth failure is thrown to the caller.
         For x As Integer = 0 To 3
+            HptwitterRequest = WebRequest.Create("https://twitter.com/statuses/update.xml")
+            HptwitterRequest.Method = "POST"
+            HptwitterRequest.Headers.Add("Authorization", "Basic " & HptwitterCredentials)
+            HptwitterRequest.ContentType = "application/x-www-form-urlencoded"
+            ' Must equal the number of bytes written below, or the request stream rejects the write.
+            HptwitterRequest.ContentLength = NewStatusBytes.Length
             Try
                 'The following line clears the default value "Expect: 100 continue".
                 'This step is needed so the second POST parameter is sent
@@ -34,7 +34,7 @@ Public Class Status
                 RequestStream.Close()
                 HptwitterRequest.GetResponse().Close()
                 Exit For
-            Catch
+            Catch When x < 3
             End Try
         Next
     End Sub

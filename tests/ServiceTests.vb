@@ -19,9 +19,9 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
-    Public Sub UpdateWithWrongPasswordPostsNothing()
+    Public Sub UpdateWithWrongPasswordThrowsAndPostsNothing()
         Status.Update("mine", "bob", "builder")
-        Status.Update("not mine", "bob", "wrong")
+        Assert.Throws(Of Net.WebException)(Sub() Status.Update("not mine", "bob", "wrong"))
         Assert.Equal("mine", Timeline.GetLatestPublicTimelineEntry().Status)
     End Sub
 
