@@ -24,7 +24,7 @@ Public Class SharedMethods
 
         ' The sample gives "06-Feb-2010 23:05:57"; the "+0000" offset is dropped, and the string
         ' is parsed with the invariant culture, whose month names and calendar are the service's.
-        DateString = String.Format("{0}-{1}-{2} {3}", Day, Month, TwitterDate.Substring(25, 5).Trim, Time)
+        DateString = String.Format("{0}-{1}-{2} {3}", Day, Month, Year, Time)
 
         Return DateTime.Parse(DateString, Globalization.CultureInfo.InvariantCulture)
     End Function
